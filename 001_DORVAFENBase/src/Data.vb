@@ -185,9 +185,12 @@ Public Class cPackedDataEntry
     End Property
     Property CDATA As String
         Get
-            Return "?CDATA not yet supported"
+            If Not HasCDATA Then Return String.Empty
+            Return _Attrlist("CDATA").AttrValue
         End Get
         Set(value As String)
+            If _Attrlist Is Nothing Then _Attrlist = New Dictionary(Of String, cPackedDataAttribute)
+            _Attrlist("CDATA") = New cPackedDataAttribute(value, "CDATA")
         End Set
     End Property
 
@@ -746,6 +749,11 @@ Public Class cParseParams
 
             If separatorChar <> "" AndAlso [cchar] = separatorChar Then
                 separatorChar = ""
+                ' The closing quote ends the value; the ";" after it is skipped.
+                _Params.Add(New ParamEntry With {.ParamName = name, .Value = ParamText.Substring(bufstart, (bPtr - 1) - bufstart)})
+                hasQuote = False
+                bPtr += 1
+                bufstart = bPtr
                 Continue While
             End If
             If Not hasQuote Then
@@ -758,6 +766,7 @@ Public Class cParseParams
                     If t = "'" OrElse t = Chr(34) Then
                         separatorChar = t
                         bPtr += 1
+                        bufstart = bPtr
                     End If
                 End If
             Else

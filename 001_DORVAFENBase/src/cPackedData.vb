@@ -91,8 +91,8 @@ Public Class cPackedData
         _AllowIndexedFields = AllowIndexedFields
     End Sub
     ''' <summary>
-    ''' Only the CSV bit of Format is looked at. Every other format is detected from the first
-    ''' character of the text.
+    ''' The CSV bit of Format selects CSV. Any other Format given is kept, so digits without "N" read
+    ''' as the unnamed layout; every other format is detected from the first character of the text.
     ''' </summary>
     Public Sub New(ByVal PackedData As String, Optional ByVal Key As String = Nothing, Optional ByVal Format As PackedDataFormatsENUM = Nothing,
                Optional ByVal CSVFieldNames() As String = Nothing, Optional ByVal CSVSepChar As String = ",", Optional ByVal AllowIndexedFields As Boolean = False, Optional ByVal RootName As String = "", Optional ByVal TrackChanges As Boolean = False)
@@ -110,7 +110,7 @@ Public Class cPackedData
         If rootname = "" Then rootname = "data"
         Me.RootEntry = New cPackedDataEntry("", rootname, 0, False, False)
         If TrackChanges Then
-            Me.RootEntry.Attributes.Add("trackchanges", New cPackedDataAttribute("true", "trackchanges"))
+            Me.RootEntry.AddAttribute("trackchanges", "true")
         End If
     End Sub
     ''' <summary>
@@ -173,6 +173,7 @@ Public Class cPackedData
         Dim FieldLen As Integer
         'Remove syrious spaces etc
         PackedData = PackedData.Trim
+        If Format <> 0 Then _PackedFormat = Format
         'Decrypt if needed
         If (Format And PackedDataFormatsENUM.CSVFormat) <> 0 Then
             ' CSV input is decrypted only when a key is given. The other formats use the "#"
@@ -369,7 +370,11 @@ Public Class cPackedData
 
 
     Private Function BuildHTTPData() As String
-        Return "?WIP"
+        Dim Params(_FldNames.Count - 1) As String
+        For I As Integer = 0 To _FldNames.Count - 1
+            Params(I) = _FldNames(I).FldName & "=" & System.Net.WebUtility.UrlEncode(_FldNames(I).Value(0))
+        Next
+        Return String.Join("&", Params)
     End Function
     ''' <summary>
     ''' Each "&amp;"-separated pair must contain exactly one "=", otherwise a "?" message is
@@ -514,7 +519,7 @@ Public Class cPackedData
                         'closing quote results in added entry
                         If CurrCharCode = ValueDelimitor Then
                             FldNr += 1
-                            pEntry = New cPackedDataEntry(value.Substring(PosFirst - 1, Pntr - PosFirst), GetCSVFieldName(FldNr), PackedDataEntryFlagsENUM.ForceQuotes Or PackedDataEntryFlagsENUM.QuotedValue And (CurrCharCode = 39), False, False)
+                            pEntry = New cPackedDataEntry(value.Substring(PosFirst - 1, Pntr - PosFirst), GetCSVFieldName(FldNr), PackedDataEntryFlagsENUM.Quoted Or PackedDataEntryFlagsENUM.UseSingleQuote And (CurrCharCode = 39), False, False)
                             pEntry.TrackChanges = TrackChanges
                             AddEntry(pEntry)
                             State = ParseCSVStates.WaitingForDelim
@@ -705,6 +710,9 @@ Public Class cPackedData
                 NewEntry = New cPackedDataEntry(childElement)
                 _HasNestedElements = True
             End If
+            For Each a As XmlAttribute In childElement.Attributes
+                NewEntry.AddAttribute(a.Name, a.Value)
+            Next
             Me.AddEntry(NewEntry)
         Next
         ' Loaded values become the baseline, so nothing reads as changed right after loading.
@@ -1140,7 +1148,7 @@ Public Class cPackedData
     ''' <summary>
     ''' Out-of-range indexes read as an empty string, and writes to them are ignored.
     ''' </summary>
-    Public Property Item(ByVal Index As Integer) As String
+    Default Public Property Item(ByVal Index As Integer) As String
         Get
             If Index < 0 Or Index >= _FldNames.Count Then Return String.Empty
             Return _FldNames(Index).Value(Nothing)
@@ -1155,7 +1163,7 @@ Public Class cPackedData
     ''' Index 0 is the series root. Index n reads the key with suffix n+1, e.g. Index 1 reads
     ''' color_2. For Index above 0 the field must exist, or the dictionary lookup throws.
     ''' </summary>
-    Public Property Item(ByVal FieldName As String, Optional ByVal Index As Integer = 0) As String
+    Default Public Property Item(ByVal FieldName As String, Optional ByVal Index As Integer = 0) As String
         Get
             If Index = 0 Then Return Value(FieldName)
             Dim FldEntry As cPackedDataEntry = _Entries(FieldName.ToLower)
@@ -1244,7 +1252,7 @@ Public Class cPackedData
     Public ReadOnly Property Flags(ByVal Index As Integer) As PackedDataEntryFlagsENUM
         Get
             If Index < 0 Or Index >= _FldNames.Count Then Return Nothing
-            Return _Entries(CType(Index, String)).Flags
+            Return _FldNames(Index).Flags
         End Get
     End Property
     Public ReadOnly Property PackedEntry(ByVal index As Integer) As cPackedDataEntry
