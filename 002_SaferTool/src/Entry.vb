@@ -35,7 +35,7 @@ Public Class Entry
     Public Sub SetItem(fldname As String, value As String)
         If Details Is Nothing Then
             ' Created with the same format and arguments as Refs, so both records behave alike.
-            Details = New cPackedData("", Nothing, DORVAFEN.Base.Constants.PackedDataFormatsENUM.stringvalueseparatedbymarker, Nothing, ",", False, "", False)
+            Details = New cPackedData("", Nothing, DORVAFEN.Base.Constants.PackedDataFormatsENUM.CSVFormat, Nothing, ",", False, "", False)
         End If
         Details(fldname, 0) = value
     End Sub
@@ -61,7 +61,7 @@ Public Class Entry
     ''' <param name="value"></param>
     Public Sub SetRef(refname As String, value As String)
         If Refs Is Nothing Then
-            Refs = New cPackedData("", Nothing, DORVAFEN.Base.Constants.PackedDataFormatsENUM.stringvalueseparatedbymarker, Nothing, ",", False, "", False)
+            Refs = New cPackedData("", Nothing, DORVAFEN.Base.Constants.PackedDataFormatsENUM.CSVFormat, Nothing, ",", False, "", False)
         End If
         Refs(refname, 0) = value
     End Sub

@@ -183,6 +183,20 @@ Public Class FrmDotInfo
         End If
     End Sub
 
+    Private Sub BackgroundThread_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundThread.DoWork
+        _CurrentWorkPackage = CType(e.Argument, WorkPackage)
+        Helper.Run(_CurrentWorkPackage)
+        e.Result = _CurrentWorkPackage
+    End Sub
+
+    Private Sub BackgroundThread_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundThread.RunWorkerCompleted
+        Cursor = Cursors.Default
+        btnSearch.ImageIndex = 0
+        _CurrentWorkPackage = Nothing
+        If _PendingWorkPackages.Count > 0 Then QuePendingWorkPackage()
+        Helper.ShowResults(CType(e.Result, WorkPackage))
+    End Sub
+
     Private Sub DumpCurNodes(Optional ByVal PageNotes As String = "")
         AppMain.DumpCurNodes(_CurNodes, PageNotes)
     End Sub
