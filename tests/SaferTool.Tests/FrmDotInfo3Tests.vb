@@ -1,0 +1,71 @@
+''' <summary>
+''' FrmDotInfo3, the default form, searches SAFER and shows each carrier's snapshot.
+''' </summary>
+Public Class FrmDotInfo3Tests
+    Implements IDisposable
+
+    Private ReadOnly _Form As FrmDotInfo3 = Create(Function() New FrmDotInfo3())
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CloseAll()
+    End Sub
+
+    Private Function Search() As List(Of FrmResults)
+        Click(_Form.btnSearch)
+        WaitUntil(Function() Application.OpenForms.OfType(Of FrmResults)().Any())
+        Return OpenForms(Of FrmResults)()
+    End Function
+
+    ' S1
+    <Fact>
+    Public Sub MainOpensFrmDotInfo3()
+        Dim main As New Thread(Sub() AppMain.Main())
+        main.Start()
+        WaitUntil(Function() Application.OpenForms.OfType(Of FrmDotInfo3)().Count() = 2)
+        Dim started As FrmDotInfo3 = OpenForms(Of FrmDotInfo3)().First(Function(f) f IsNot _Form)
+        started.Invoke(New Action(AddressOf started.Close))
+        Assert.True(main.Join(10000))
+    End Sub
+
+    ' S9, and Get Report for its result (S12)
+    <Fact>
+    Public Sub SearchByUsdotNumberShowsTheSnapshot()
+        OnUi(Sub() _Form.txtDotNr.Text = "1234567")
+        Dim r As FrmResults = Search().Single()
+        Assert.Equal("ACME FREIGHT LINES INC", r.txtName.Text)
+        Assert.Equal("1234567", r.lblDotNr.Text)
+        Assert.Equal("MC-345678", r.lblDocket.Text)
+        Assert.Equal("ACME EXPRESS", r.lblDBA.Text)
+        Assert.Equal("DALLAS, TX", r.lblLocation.Text)
+        Assert.Contains("L&I Carrier Report: ACME FREIGHT LINES INC", GetReport(r))
+    End Sub
+
+    ' S10
+    <Fact>
+    Public Sub SearchByMcMxNumber()
+        OnUi(Sub() _Form.txtMcNr.Text = "401228")
+        Dim r As FrmResults = Search().Single()
+        Assert.Equal("SIERRA MADRE TRANSPORTES SA", r.txtName.Text)
+        Assert.Equal("MONTERREY, NL", r.lblLocation.Text)
+    End Sub
+
+    ' S11
+    <Fact>
+    Public Sub SearchByNameShowsTheSnapshotOfEachMatch()
+        OnUi(Sub() _Form.txtName.Text = "acme")
+        Click(_Form.btnSearch)
+        WaitUntil(Function() Application.OpenForms.OfType(Of FrmResults)().Count() = 2)
+        Assert.Equal({"1234567", "1234568"}, OpenForms(Of FrmResults)().Select(Function(r) r.lblDotNr.Text).OrderBy(Function(n) n))
+    End Sub
+
+    ' S12
+    <Fact>
+    Public Sub NoInputOrNoRecordIsTold()
+        Click(_Form.btnSearch)
+        Assert.Equal("Can't search: Incomplete information entered, please try again", TakeMessage())
+        OnUi(Sub() _Form.txtName.Text = "Nobody")
+        Click(_Form.btnSearch)
+        Assert.Equal("Search: No carrier found, please check the spelling and try again", TakeMessage())
+    End Sub
+
+End Class
