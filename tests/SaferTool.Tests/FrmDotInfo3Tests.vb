@@ -10,12 +10,6 @@ Public Class FrmDotInfo3Tests
         CloseAll()
     End Sub
 
-    Private Function Search() As List(Of FrmResults)
-        Click(_Form.btnSearch)
-        WaitUntil(Function() Application.OpenForms.OfType(Of FrmResults)().Any())
-        Return OpenForms(Of FrmResults)()
-    End Function
-
     ' S1
     <Fact>
     Public Sub MainOpensFrmDotInfo3()
@@ -31,7 +25,7 @@ Public Class FrmDotInfo3Tests
     <Fact>
     Public Sub SearchByUsdotNumberShowsTheSnapshot()
         OnUi(Sub() _Form.txtDotNr.Text = "1234567")
-        Dim r As FrmResults = Search().Single()
+        Dim r As FrmResults = Search(_Form.btnSearch).Single()
         Assert.Equal("ACME FREIGHT LINES INC", r.txtName.Text)
         Assert.Equal("1234567", r.lblDotNr.Text)
         Assert.Equal("MC-345678", r.lblDocket.Text)
@@ -44,7 +38,7 @@ Public Class FrmDotInfo3Tests
     <Fact>
     Public Sub SearchByMcMxNumber()
         OnUi(Sub() _Form.txtMcNr.Text = "401228")
-        Dim r As FrmResults = Search().Single()
+        Dim r As FrmResults = Search(_Form.btnSearch).Single()
         Assert.Equal("SIERRA MADRE TRANSPORTES SA", r.txtName.Text)
         Assert.Equal("MONTERREY, NL", r.lblLocation.Text)
     End Sub
@@ -53,9 +47,7 @@ Public Class FrmDotInfo3Tests
     <Fact>
     Public Sub SearchByNameShowsTheSnapshotOfEachMatch()
         OnUi(Sub() _Form.txtName.Text = "acme")
-        Click(_Form.btnSearch)
-        WaitUntil(Function() Application.OpenForms.OfType(Of FrmResults)().Count() = 2)
-        Assert.Equal({"1234567", "1234568"}, OpenForms(Of FrmResults)().Select(Function(r) r.lblDotNr.Text).OrderBy(Function(n) n))
+        Assert.Equal({"1234567", "1234568"}, Search(_Form.btnSearch).Select(Function(r) r.lblDotNr.Text).OrderBy(Function(n) n))
     End Sub
 
     ' S12

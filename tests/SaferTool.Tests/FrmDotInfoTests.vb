@@ -13,12 +13,6 @@ Public Class FrmDotInfoTests
         CloseAll()
     End Sub
 
-    Private Function Search() As List(Of FrmResults)
-        Click(_Form.btnSearch)
-        WaitUntil(Function() Application.OpenForms.OfType(Of FrmResults)().Any())
-        Return OpenForms(Of FrmResults)()
-    End Function
-
     Private Sub SetState(name As String)
         OnUi(Sub() _Form.cboState.SelectedIndex = _Form.cboState.FindStringExact(name))
     End Sub
@@ -28,7 +22,7 @@ Public Class FrmDotInfoTests
     Public Sub SearchByLegalNameAndStateShowsEachCarrier()
         OnUi(Sub() _Form.txtName.Text = "acme")
         SetState("TEXAS")
-        Dim results As List(Of FrmResults) = Search()
+        Dim results As List(Of FrmResults) = Search(_Form.btnSearch)
         Assert.Equal({"ACME FREIGHT LINES INC", "ACME HAULING LLC"}, results.Select(Function(r) r.txtName.Text).OrderBy(Function(n) n))
         Dim acme As FrmResults = results.First(Function(r) r.lblDotNr.Text = "1234567")
         Assert.Equal("MC345678", acme.lblDocket.Text)
@@ -43,14 +37,14 @@ Public Class FrmDotInfoTests
                  _Form.radioDBA.IsChecked = True
              End Sub)
         SetState("ARIZONA")
-        Assert.Equal("DESERT SUN LOGISTICS LLC", Search().Single().txtName.Text)
+        Assert.Equal("DESERT SUN LOGISTICS LLC", Search(_Form.btnSearch).Single().txtName.Text)
     End Sub
 
     ' S3
     <Fact>
     Public Sub SearchByDotNumber()
         OnUi(Sub() _Form.txtDotNr.Text = "2045316")
-        Dim r As FrmResults = Search().Single()
+        Dim r As FrmResults = Search(_Form.btnSearch).Single()
         Assert.Equal("MAPLE LEAF TRUCKING LTD", r.txtName.Text)
         Assert.Equal("TORONTO, ON", r.lblLocation.Text)
     End Sub
@@ -59,7 +53,7 @@ Public Class FrmDotInfoTests
     <Fact>
     Public Sub SearchByMcNumber()
         OnUi(Sub() _Form.txtMcNr.Text = "401229")
-        Dim r As FrmResults = Search().Single()
+        Dim r As FrmResults = Search(_Form.btnSearch).Single()
         Assert.Equal("TRIPLE CROWN EXPRESS", r.txtName.Text)
         Assert.Equal("2045319", r.lblDotNr.Text)
     End Sub
@@ -109,7 +103,7 @@ Public Class FrmDotInfoTests
             silent.Stop()
             UseProxy(SitePort)
         End Try
-        Assert.Equal("ACME FREIGHT LINES INC", Search().Single().txtName.Text)
+        Assert.Equal("ACME FREIGHT LINES INC", Search(_Form.btnSearch).Single().txtName.Text)
         Assert.Equal("", OnUi(Function() _Form.lblStatus.Text))
     End Sub
 
@@ -142,7 +136,7 @@ Public Class FrmDotInfoTests
     <Fact>
     Public Sub GetReportWritesTheReportToTheTempFolder()
         OnUi(Sub() _Form.txtDotNr.Text = "2045314")
-        Dim r As FrmResults = Search().Single()
+        Dim r As FrmResults = Search(_Form.btnSearch).Single()
         Assert.Equal("GREAT LAKES TANK LINES", r.txtName.Text)
         Dim text As String = GetReport(r)
         Assert.StartsWith("%PDF", text)

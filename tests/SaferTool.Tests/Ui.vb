@@ -57,6 +57,15 @@ Public Module Ui
         _Host.BeginInvoke(New Action(Sub() c.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})))
     End Sub
 
+    ''' <summary>
+    ''' Clicks the search button and returns the result forms that open.
+    ''' </summary>
+    Public Function Search(button As Control) As List(Of FrmResults)
+        Click(button)
+        WaitUntil(Function() Application.OpenForms.OfType(Of FrmResults)().Any())
+        Return OpenForms(Of FrmResults)()
+    End Function
+
     Public Sub WaitUntil(condition As Func(Of Boolean), Optional seconds As Integer = 20)
         Dim limit As Date = Now.AddSeconds(seconds)
         Do Until OnUi(condition)
