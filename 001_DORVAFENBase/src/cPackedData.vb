@@ -91,8 +91,8 @@ Public Class cPackedData
         _AllowIndexedFields = AllowIndexedFields
     End Sub
     ''' <summary>
-    ''' The CSV bit of Format selects CSV. Any other Format given is kept, so digits without "N" read
-    ''' as the unnamed layout; every other format is detected from the first character of the text.
+    ''' The CSV bit of Format selects CSV, and a FormatData Format is kept, so digits without "N" read
+    ''' as the unnamed layout. Every other format is detected from the first character of the text.
     ''' </summary>
     Public Sub New(ByVal PackedData As String, Optional ByVal Key As String = Nothing, Optional ByVal Format As PackedDataFormatsENUM = Nothing,
                Optional ByVal CSVFieldNames() As String = Nothing, Optional ByVal CSVSepChar As String = ",", Optional ByVal AllowIndexedFields As Boolean = False, Optional ByVal RootName As String = "", Optional ByVal TrackChanges As Boolean = False)
@@ -173,7 +173,7 @@ Public Class cPackedData
         Dim FieldLen As Integer
         'Remove syrious spaces etc
         PackedData = PackedData.Trim
-        If Format <> 0 Then _PackedFormat = Format
+        If (Format And PackedDataFormatsENUM.FormatData) <> 0 Then _PackedFormat = Format
         'Decrypt if needed
         If (Format And PackedDataFormatsENUM.CSVFormat) <> 0 Then
             ' CSV input is decrypted only when a key is given. The other formats use the "#"
