@@ -54,10 +54,7 @@ Public Class FrmDotInfo3
     End Sub
 
     Private Sub QuePendingWorkPackage()
-        If BackgroundThread Is Nothing Then
-            BackgroundThread = New System.ComponentModel.BackgroundWorker
-            BackgroundThread.WorkerSupportsCancellation = True
-        End If
+        If BackgroundThread Is Nothing Then BackgroundThread = New System.ComponentModel.BackgroundWorker
         Cursor = Cursors.WaitCursor
         ' Image 1 is "Cancel.gif": while it shows, a click cancels the request.
         btnSearch.ImageIndex = 1
