@@ -166,7 +166,7 @@ Public Class cPackedDataEntry
 
     ReadOnly Property AttrList As String()
         Get
-            If Not HasAttributes Then Return New String(0) {}
+            If Not HasAttributes Then Return New String() {}
             Dim retarr(Me.AttributeCount - 1) As String
             Dim n As Integer = 0
             For Each kv As KeyValuePair(Of String, cPackedDataAttribute) In _Attrlist
@@ -304,7 +304,7 @@ Public Class cPackedDataEntry
             If _TrackChanges Then
                 If isNew Then Attr("added") = "true"
                 ' Check for 1st modify
-                If s = FieldStateENUM.Unchanged AndAlso Not value = Attr("orivalue") Then Attr("orivalue") = _Value
+                If s = FieldStateENUM.Unchanged AndAlso Not value = _Value Then Attr("orivalue") = _Value
             End If
             _Value = value
             ' Remove the Orivale Attribute if orignal = new value
@@ -471,10 +471,10 @@ Public Class cParseLines
     ''' </summary>
     Default ReadOnly Property Line(Index As Integer, Optional offset As Integer = 0, Optional Length As Integer = -1) As String
         Get
-            Dim retstr As String = _Buffer.Substring(_Lines(Index).offset, _Lines(Index).length)
-            If retstr.Length = 0 Then Return retstr
-            If Length = 0 Then Length = _Lines(Index).length
             If Index < _Lines.Count Then
+                Dim retstr As String = _Buffer.Substring(_Lines(Index).offset, _Lines(Index).length)
+                If retstr.Length = 0 Then Return retstr
+                If Length = 0 Then Length = _Lines(Index).length
                 If Length = -1 Then
                     Length = _Lines(Index).length
                 Else
@@ -598,7 +598,7 @@ Public Class cParseLines
             Dim lastIndex As Integer = _Entries.Count - 1
             For i As Integer = 0 To _Entries.Count - 1
                 sb.Append(_Entries(i).Entry(PackedDataFormatsENUM.CSVFormat))
-                If i <> lastIndex Then sb.Append(",")
+                If i <> lastIndex Then sb.Append(CSVSepChar)
             Next
             Return sb.ToString
         End Get
@@ -730,8 +730,9 @@ Public Class cParseParams
         ParseParams(ParamText)
     End Sub
     ''' <summary>
-    ''' Text before '=' becomes the name, and the value runs to the next ';' or the end of the text.
-    ''' Later '=' characters stay in the value, and text with no '=' yields no entries.
+    ''' Text before '=' becomes the name, and the value runs to the next ';' or the end of the text;
+    ''' a quoted value runs to its closing quote. Later '=' characters stay in the value, and text
+    ''' with no '=' yields no entries.
     ''' </summary>
     Private Sub ParseParams(ByVal ParamText As String)
         Dim [cchar] As String
@@ -770,7 +771,7 @@ Public Class cParseParams
                     End If
                 End If
             Else
-                If [cchar] = ";" OrElse bPtr = ParamText.Length Then
+                If ([cchar] = ";" AndAlso separatorChar = "") OrElse bPtr = ParamText.Length Then
                     If [cchar] = ";" Then
                         value = ParamText.Substring(bufstart, (bPtr - 1) - bufstart)
                     Else

@@ -667,7 +667,6 @@ Public Class cPackedData
             Return True
         End If
         Dim RootElement As XmlElement = Nothing
-        RootEntry = Nothing
         For Each X As Object In _XMLDoc.ChildNodes
             If TypeOf X Is XmlElement Then
                 If RootElement Is Nothing Then
@@ -682,6 +681,7 @@ Public Class cPackedData
             Debug.Print("CPackedData.CopyXMLDocToPackedData,Unknown node type")
             Return "UseInternal"
         Next
+        RootEntry = Nothing
         With RootElement
             RootEntry = New cPackedDataEntry("", .Name, 0, False, False)
             ' Root attributes are copied, so a "trackchanges" attribute on the root turns tracking
@@ -1099,7 +1099,7 @@ Public Class cPackedData
     End Property
     Public Function Contains(ByVal fldname As String) As Boolean
         If _Entries Is Nothing Then Return False
-        Return _Entries.ContainsKey(fldname)
+        Return _Entries.ContainsKey(fldname.ToLower)
     End Function
     ''' <summary>
     ''' The lookup ignores case. A missing field gives an empty string.

@@ -29,12 +29,14 @@ Public Class PackedDataTests
         Assert.Equal("a<b", pd.PackedEntry("Note").CDATA)
         Assert.Equal("x & y", pd.Value("Flag"))
         Assert.Equal("Bob", New cPackedData("<data><!-- note --><Name>Bob</Name></data>").Value("Name"))
+        Assert.Equal("1", New cPackedData("<?xml-stylesheet href='s.xsl'?><data><a>1</a></data>").Value("a"))
     End Sub
 
     <Fact>
     Public Sub XmlFallbackParserErrors()
         Assert.Contains("?XML Parse Error", Assert.Throws(Of Exception)(Function() New cPackedData("<data><Name>Bob</Name>")).Message)
         Assert.Contains("Unterminated CDATA", Assert.Throws(Of Exception)(Function() New cPackedData("<data><A><![CDATA[x</A></data>")).Message)
+        Assert.Contains("Invalid token or misformed comment", Assert.Throws(Of Exception)(Function() New cPackedData("<!DOCTYPE data><data><a>1</a></data>")).Message)
         Assert.Contains("Missing attribute start quote", Assert.Throws(Of Exception)(Function() New cPackedData("<data><A x=1>v</A></data>")).Message)
     End Sub
 
@@ -128,8 +130,7 @@ Public Class PackedDataTests
         Assert.Equal("Color_2=blue", pd.List(4))
         Assert.Equal("<N>42</N>", pd.Entries()(1))
         Assert.True(pd.Exists("NAME"))
-        Assert.False(pd.Contains("Name"))
-        Assert.True(pd.Contains("name"))
+        Assert.True(pd.Contains("Name"))
         pd(0) = "Al"
         pd("Extra") = "x"
         Dim copy As cPackedData = CType(pd.Clone(), cPackedData)
@@ -153,6 +154,10 @@ Public Class PackedDataTests
         Assert.Equal("Bob", e.OriginalValue)
         pd.Value("Name") = "Bob"
         Assert.Equal(FieldStateENUM.Unchanged, e.FieldState)
+        pd.Value("Name") = "Bob"
+        Assert.Equal(FieldStateENUM.Unchanged, e.FieldState)
+        pd.Value("Name") = ""
+        Assert.Equal(FieldStateENUM.Modified, e.FieldState)
         pd.Value("Name") = "Cy"
         pd.TrackChanges = False
         Assert.Equal(FieldStateENUM.Unchanged, e.FieldState)

@@ -81,10 +81,12 @@ Public Class SupportTests
         Assert.Equal("de", pl.Line(2, 1, 2))
         Assert.Equal("ef", pl.Line(2, 2))
         Assert.Equal("", pl.Line(2, 9, 2))
+        Assert.Equal("", pl.Line(99))
         pl.ParseCSV(1)
         Assert.Equal(3, pl.ItemCount)
         Assert.Equal("x y", pl.Item(1))
         Assert.Equal("B,'x y',3", pl.CSV)
+        Assert.Equal("B;'x y';3", pl.CSV(";"))
         Assert.Throws(Of Exception)(Sub() pl.ParseCSV("'open"))
     End Sub
 
@@ -100,6 +102,10 @@ Public Class SupportTests
         Assert.Equal("other", pp("Other"))
         Assert.Equal("", pp(0))
         Assert.Equal("", pp.Value("missing"))
+        pp = New cParseParams("host=db.local;pass='p;w=d';port=5432")
+        Assert.Equal(3, pp.Count)
+        Assert.Equal("p;w=d", pp.Value("pass"))
+        Assert.Equal("5432", pp.Value("port"))
     End Sub
 
     ' B12
@@ -126,6 +132,7 @@ Public Class SupportTests
         Assert.Equal("Bob's, ""B""", e.Entry(PackedDataFormatsENUM.CSVFormat))
         Assert.Equal("""Bob`s, ""B""""", e.Entry(PackedDataFormatsENUM.PackedCSVComputed))
         Assert.Equal("'x'", New cPackedDataEntry("x", "F", PackedDataEntryFlagsENUM.Quoted Or PackedDataEntryFlagsENUM.UseSingleQuote).Entry(PackedDataFormatsENUM.CSVFormat))
+        Assert.Empty(New cPackedDataEntry("x", "F").AttrList)
         Assert.False(e.HasCDATA)
         e.CDATA = "a<b"
         Assert.True(e.HasCDATA)
