@@ -681,7 +681,6 @@ Public Class cPackedData
             Debug.Print("CPackedData.CopyXMLDocToPackedData,Unknown node type")
             Return "UseInternal"
         Next
-        RootEntry = Nothing
         With RootElement
             RootEntry = New cPackedDataEntry("", .Name, 0, False, False)
             ' Root attributes are copied, so a "trackchanges" attribute on the root turns tracking
