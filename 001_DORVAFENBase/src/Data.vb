@@ -180,17 +180,17 @@ Public Class cPackedDataEntry
     ReadOnly Property HasCDATA As Boolean
         Get
             If _Attrlist Is Nothing Then Return False
-            Return _Attrlist.ContainsKey("CDATA")
+            Return _Attrlist.ContainsKey("cdata")
         End Get
     End Property
     Property CDATA As String
         Get
             If Not HasCDATA Then Return String.Empty
-            Return _Attrlist("CDATA").AttrValue
+            Return _Attrlist("cdata").AttrValue
         End Get
         Set(value As String)
             If _Attrlist Is Nothing Then _Attrlist = New Dictionary(Of String, cPackedDataAttribute)
-            _Attrlist("CDATA") = New cPackedDataAttribute(value, "CDATA")
+            _Attrlist("cdata") = New cPackedDataAttribute(value, "CDATA")
         End Set
     End Property
 
@@ -341,11 +341,11 @@ Public Class cPackedDataEntry
         Dim sb As New StringBuilder(_FldName)
         If Me._Attrlist IsNot Nothing Then
             For Each att As KeyValuePair(Of String, cPackedDataAttribute) In _Attrlist
-                sb.AppendFormat(" {1}={0}{2}{0}", Chr(34), att.Value.AttrName, att.Value.AttrValue)
+                sb.AppendFormat(" {1}={0}{2}{0}", Chr(34), att.Value.AttrName, cHtmlEncoder.EncodeValue(att.Value.AttrValue))
             Next
         End If
-        ' Only the element value is encoded, and attribute values are written as stored. The
-        ' closing tag comes from GetXMLClosingEntry.
+        ' The element value and the attribute values are encoded. The closing tag comes from
+        ' GetXMLClosingEntry.
         Return String.Format("<{0}>{1}", sb, cHtmlEncoder.EncodeValue(_Value))
     End Function
 
@@ -398,7 +398,7 @@ Public Class cPackedDataEntry
                 Dim sb As New StringBuilder(_FldName)
                 If Me._Attrlist IsNot Nothing Then
                     For Each att As KeyValuePair(Of String, cPackedDataAttribute) In _Attrlist
-                        sb.AppendFormat(" {1}={0}{2}{0}", Chr(34), att.Value.AttrName, att.Value.AttrValue)
+                        sb.AppendFormat(" {1}={0}{2}{0}", Chr(34), att.Value.AttrName, cHtmlEncoder.EncodeValue(att.Value.AttrValue))
                     Next
                 End If
                 Dim s As String
@@ -421,11 +421,11 @@ Public Class cPackedDataEntry
 
     Function StripAttr(ByVal Value As String) As String
 
-        Dim p As Integer = _Value.IndexOf(" ")
+        Dim p As Integer = Value.IndexOf(" ")
         If p = -1 Then
-            Return _Value
+            Return Value
         Else
-            Return _Value.Substring(0, p)
+            Return Value.Substring(0, p)
         End If
     End Function
 End Class

@@ -113,8 +113,9 @@ Public Class cConfig
         If _Properties Is Nothing Then _Properties = New SortedDictionary(Of String, cConfigProperty)
         If _Properties.ContainsKey(PropertyName) Then
             prop = _Properties(PropertyName)
-            If PropertyValue <> prop.PropertyValue Then
+            If PropertyValue <> prop.PropertyValue OrElse (PropertyFlags <> 0 AndAlso PropertyFlags <> prop.PropertyFlags) Then
                 prop.PropertyValue = PropertyValue
+                If PropertyFlags <> 0 Then prop.PropertyFlags = PropertyFlags
                 If Not _Dirty Then
                     _Dirty = True
                     RaiseEvent DirtyChanged(Me, New ConfigEventArgs(PropertyName, PropertyValue, PropertyFlags, DoSave, Dirty))

@@ -10,13 +10,13 @@ Public Class cCrypto
 
     Private _KeyProvider As New DESCryptoServiceProvider()
     Private _UseCDATA As Boolean
-    Private Shared _KeyIV(7) As Byte
+    Private _KeyIV(7) As Byte
 
     ''' <summary>
     ''' CreateCrypto 
     ''' - Generates a Default Crypto using the Base KeyIV and Key
-    ''' - Unless changed, all encryption/decryptions executed within this process
-    ''' will use this KeyIV and Key
+    ''' - Each cCrypto created this way uses this KeyIV and Key for its
+    ''' encryption/decryptions
     ''' - Should use a Sharedsecret exchange (PKCS5) to generate a session key for stronger security.
     ''' </summary>
     ''' <returns></returns>
@@ -29,7 +29,7 @@ Public Class cCrypto
 
     ''' <summary>
     ''' CreateCrypto - Generates a Default Crypto using the 8-byte Key with this 
-    ''' KeyIV. Unless Changed, encrypt-decrypt within this process will use this
+    ''' KeyIV. Encrypt-decrypt through this cCrypto will use this
     ''' KeyIV and Key for Security.
     ''' </summary>
     ''' <param name="KY"></param>

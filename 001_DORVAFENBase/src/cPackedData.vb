@@ -25,7 +25,7 @@ Public Class cPackedData
     Private _PackedFormat As PackedDataFormatsENUM
     'Fields etc, for CSV support
     Private _CSVFieldNames() As String
-    Private _CSVSepChar As String
+    Private _CSVSepChar As String = ","
     'insert later as property -> no slack param
     Private vbQuote As String = """"
     'supporting file earlier versions
@@ -279,7 +279,8 @@ Public Class cPackedData
 
         End Get
         Set(value As String)
-            ParseHTTPData(value)
+            Dim Res As String = ParseHTTPData(value)
+            If Res <> "OK" Then Throw New Exception(Res)
         End Set
     End Property
 
@@ -307,7 +308,7 @@ Public Class cPackedData
                 Throw New Exception(Result)
             End If
             'is this an array?
-            If (_Entries.Count = 1 AndAlso _FldNames(0).FldName = "data") Then
+            If (_Entries.Count = 1 AndAlso _FldNames(0).FldName = "data" AndAlso _Entries("data").Value(0).StartsWith("<")) Then
                 'yes, try copy out data
                 Result = ParseXML(_Entries("data").Value(0), Nothing)
                 If Result <> "OK" Then
@@ -346,7 +347,7 @@ Public Class cPackedData
         Dim J As Integer = _FldNames.Count - 1
         For I As Integer = 0 To J
             sb.Append(_FldNames(I).Entry(Format))
-            If I <> J Then sb.Append(",")
+            If I <> J Then sb.Append(_CSVSepChar)
         Next
         Return sb.ToString
     End Function
@@ -401,7 +402,7 @@ Public Class cPackedData
     End Function
     ''' <summary>
     ''' Values are HTML-decoded first, then "+" becomes a space and "%XX" becomes one character. A
-    ''' "%" with fewer than two characters after it is kept as is.
+    ''' "%" not followed by two hex digits is kept as is.
     ''' </summary>
     Private Function DecodeHTTPString(ByVal Value As String) As String
         Dim dummy As String = ""
@@ -431,7 +432,7 @@ Public Class cPackedData
             End While
         Catch ex As Exception
             ' On an exception the text decoded so far is returned.
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
         Return sRet.ToString
     End Function
@@ -439,7 +440,7 @@ Public Class cPackedData
         Try
             ' Chr maps codes above 127 through the system ANSI code page, so multi-byte UTF-8
             ' sequences such as %C3%A9 become two characters.
-            ASCIIChr = Chr(Val("&h" & HexValue))
+            ASCIIChr = Chr(Convert.ToInt32(HexValue, 16))
             Return True
         Catch ex As Exception
             Return False
@@ -485,7 +486,7 @@ Public Class cPackedData
                         Select Case CurrCharCode
                             Case SepCode
                                 State = ParseCSVStates.WaitingForData
-                            Case 9, 32, 10 'ignore tab,space,linefeed. Let them = end of data
+                            Case 9, 32, 10, 13 'ignore tab,space,line ends. Let them = end of data
                             Case Else
                                 Return String.Format("?CSV Parse Error, expecting '<' at position {0}", Pntr)
                         End Select
@@ -507,7 +508,7 @@ Public Class cPackedData
                                 'need to read until closing quote
                                 ValueDelimitor = CurrCharCode
 
-                            Case 32, 9 'ignore tab,space
+                            Case 32, 9, 10, 13 'ignore tab,space,line ends
 
                             Case Else
                                 PosFirst = Pntr
@@ -576,7 +577,7 @@ Public Class cPackedData
                     doc.LoadXml(Me.XML)
                     Return doc
                 Catch ex As Exception
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                 End Try
             End If
             Dim declaration As System.Xml.XmlNode = doc.CreateNode(XmlNodeType.XmlDeclaration, "", "")
@@ -732,7 +733,7 @@ Public Class cPackedData
             If Res <> "UseInternal" Then Return Res
         Catch ex As Exception
             Debug.Print(ex.Message)
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             'ignore errors and fallback to custom parser
         End Try
         _XMLDoc = Nothing
@@ -917,10 +918,10 @@ Public Class cPackedData
                                         If AttributeList Is Nothing Then
                                             AttributeList = New Dictionary(Of String, cPackedDataAttribute)
                                         End If
-                                        If AttributeList.ContainsKey("CDATA") Then
+                                        If AttributeList.ContainsKey("cdata") Then
                                             Return String.Format("?XML Parse Error,Multiple CDATA defined at position {0},Line {1}.{2}", PntrThis, LineNr, CurPos + 1)
                                         End If
-                                        AttributeList.Add("CDATA", New cPackedDataAttribute(Value.Substring(PntrThis + 7, CDataEnd - PntrThis - 7), "CDATA"))
+                                        AttributeList.Add("cdata", New cPackedDataAttribute(Value.Substring(PntrThis + 7, CDataEnd - PntrThis - 7), "CDATA"))
                                         PntrThis = CDataEnd + 3
                                         state = ParseXMLStates.ReadingValue
                                     Else
@@ -1138,7 +1139,7 @@ Public Class cPackedData
     Public ReadOnly Property PackedData(Optional ByVal ReturnFormat As PackedDataFormatsENUM = -1, Optional ByVal Key As String = Nothing) As String
         Get
             If ReturnFormat = -1 Then
-                Return BuildPackedData(_PackedFormat)
+                Return BuildPackedData(_PackedFormat, Key)
             Else
                 Return BuildPackedData(ReturnFormat, Key)
             End If

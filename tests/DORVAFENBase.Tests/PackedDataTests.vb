@@ -18,6 +18,9 @@ Public Class PackedDataTests
         Dim doc As Xml.XmlDocument = pd.GetXMLDocument(True)
         Assert.Equal("x", doc.DocumentElement.Item("Name").GetAttribute("type"))
         Assert.Equal("42", New cPackedData(pd.XML).Value("Age"))
+        pd.RootEntry.Attr("title") = "a ""b"" & <c>"
+        Assert.Equal("a ""b"" & <c>", New cPackedData(pd.XML).RootEntry.Attr("title"))
+        Assert.Equal("hello", New cPackedData("<rec><data>hello</data></rec>").Value("data"))
     End Sub
 
     ' B1: text XmlDocument rejects goes to the hand parser, which keeps CDATA and skips comments.
@@ -57,6 +60,7 @@ Public Class PackedDataTests
         Dim opened As New cPackedData(secret, "key1")
         Assert.Equal("Bob", opened.Value("Name"))
         Assert.True((opened.PackedFormat And PackedDataFormatsENUM.FormatEncrypted) <> 0)
+        Assert.Equal("Bob", New cPackedData(opened.PackedData(, "key1"), "key1").Value("Name"))
     End Sub
 
     <Fact>
@@ -75,7 +79,14 @@ Public Class PackedDataTests
         Assert.Equal("a,'b c',,""d""", pd.CSV)
         Assert.Equal(PackedDataEntryFlagsENUM.Quoted Or PackedDataEntryFlagsENUM.UseSingleQuote, pd.Flags(1))
         Assert.Equal(PackedDataEntryFlagsENUM.Quoted, pd.Flags(3))
-        Assert.Equal({"1", "two"}, New cPackedData("1;two", Nothing, PackedDataFormatsENUM.CSVFormat, Nothing, ";").Items)
+        Dim semi As New cPackedData("1;two", Nothing, PackedDataFormatsENUM.CSVFormat, Nothing, ";")
+        Assert.Equal({"1", "two"}, semi.Items)
+        Assert.Equal("1;two", semi.CSV)
+        Dim made As New cPackedData(PackedDataFormatsENUM.CSVFormat)
+        made.CSV = "a,'b'" & vbCrLf
+        Assert.Equal({"a", "b"}, made.Items)
+        made.CSV = "a,b" & vbCrLf
+        Assert.Equal({"a", "b"}, made.Items)
     End Sub
 
     <Fact>
@@ -108,6 +119,7 @@ Public Class PackedDataTests
         back.HTTPData = pd.HTTPData
         Assert.Equal(pd.List, back.List)
         Assert.Equal("p&q=r", back.Value("c"))
+        Assert.Equal("?Parse Error for paramater #2", Assert.Throws(Of Exception)(Sub() back.HTTPData = "a=1&b").Message)
     End Sub
 
     ' B6: field access, repeated fields, lists and Clone.
@@ -158,7 +170,12 @@ Public Class PackedDataTests
         Assert.Equal(FieldStateENUM.Unchanged, e.FieldState)
         pd.Value("Name") = ""
         Assert.Equal(FieldStateENUM.Modified, e.FieldState)
+        pd.Value("Name") = "a ""b"""
+        pd.AcceptChanges()
         pd.Value("Name") = "Cy"
+        Dim doc As New Xml.XmlDocument()
+        doc.LoadXml(pd.XML)
+        Assert.Equal("a ""b""", doc.DocumentElement.Item("Name").GetAttribute("orivalue"))
         pd.TrackChanges = False
         Assert.Equal(FieldStateENUM.Unchanged, e.FieldState)
         Assert.Equal("Cy", e.OriginalValue)

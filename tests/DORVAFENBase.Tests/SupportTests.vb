@@ -17,8 +17,11 @@ Public Class SupportTests
             cfg.SetConfigProperty("Password", "s3cret", &H400)
             Assert.Equal({"Count", "Rate", "On", "User", "Password"}, changed)
             Assert.Equal({True, False, True, False}, dirty)
+            cfg.SetConfigProperty("Pin", "p1n-code", 0, False)
+            cfg.SetConfigProperty("Pin", "p1n-code", &H400)
             Dim text As String = IO.File.ReadAllText(file)
             Assert.DoesNotContain("s3cret", text)
+            Assert.DoesNotContain("p1n-code", text)
             Assert.DoesNotContain(">User<", text)
 
             Dim loaded As New cConfig("Test", file, True)
@@ -59,6 +62,8 @@ Public Class SupportTests
         Dim keyed As cCrypto = cCrypto.CreateCrypto("my key")
         Dim cipher As String = keyed.Encrypt("hello")
         Assert.NotEqual(def.Encrypt("hello"), cipher)
+        Assert.Equal("hello", keyed.Decrypt(cipher))
+        cCrypto.CreateCrypto("another key")
         Assert.Equal("hello", keyed.Decrypt(cipher))
         Dim kv As cCrypto = cCrypto.CreateCrypto(New Byte() {9, 9, 9, 9, 1, 1, 1, 1}, New Byte() {1, 2, 3, 4, 5, 6, 7, 8})
         Dim wrapped As String = kv.Encrypt("hello", True)
@@ -106,6 +111,7 @@ Public Class SupportTests
         Assert.Equal(3, pp.Count)
         Assert.Equal("p;w=d", pp.Value("pass"))
         Assert.Equal("5432", pp.Value("port"))
+        Assert.Equal("x", New cParseParams("a='x'").Value("a"))
     End Sub
 
     ' B12
@@ -133,6 +139,7 @@ Public Class SupportTests
         Assert.Equal("""Bob`s, ""B""""", e.Entry(PackedDataFormatsENUM.PackedCSVComputed))
         Assert.Equal("'x'", New cPackedDataEntry("x", "F", PackedDataEntryFlagsENUM.Quoted Or PackedDataEntryFlagsENUM.UseSingleQuote).Entry(PackedDataFormatsENUM.CSVFormat))
         Assert.Empty(New cPackedDataEntry("x", "F").AttrList)
+        Assert.Equal("td", e.StripAttr("td class=x"))
         Assert.False(e.HasCDATA)
         e.CDATA = "a<b"
         Assert.True(e.HasCDATA)
