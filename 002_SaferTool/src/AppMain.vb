@@ -45,12 +45,13 @@ Module AppMain
             ' The text before the first comma of FullName is the assembly's simple name.
             Dim ns As String = Reflection.Assembly.GetExecutingAssembly().FullName.Substring(0, Reflection.Assembly.GetExecutingAssembly().FullName.IndexOf(","))
             Dim resname As String = ns & "." & New Reflection.AssemblyName(args.Name).Name & ".dll"
-            Dim stream As System.IO.Stream = Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(resname)
-            If stream IsNot Nothing Then
-                Dim assemblyData As Byte() = New Byte(CInt(stream.Length)) {}
-                stream.Read(assemblyData, 0, CInt(stream.Length))
-                Return Reflection.Assembly.Load(assemblyData)
-            End If
+            Using stream As System.IO.Stream = Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(resname)
+                If stream IsNot Nothing Then
+                    Dim assemblyData As Byte() = New Byte(CInt(stream.Length)) {}
+                    stream.Read(assemblyData, 0, CInt(stream.Length))
+                    Return Reflection.Assembly.Load(assemblyData)
+                End If
+            End Using
             Return Nothing
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -60,9 +61,9 @@ Module AppMain
 
     Function TimeStamp() As String
         Dim dt As System.DateTime = Now()
-        ' Builds a four-digit year followed by two-digit month, day, hour and second and a
+        ' Builds a four-digit year followed by two-digit month, day, hour, minute and second and a
         ' three-digit millisecond.
-        Return dt.Year & dt.Month.ToString("00") & dt.Day.ToString("00") & dt.Hour.ToString("00") & dt.Second.ToString("00") & dt.Millisecond.ToString("000")
+        Return dt.Year & dt.Month.ToString("00") & dt.Day.ToString("00") & dt.Hour.ToString("00") & dt.Minute.ToString("00") & dt.Second.ToString("00") & dt.Millisecond.ToString("000")
     End Function
 
     ''' <summary>

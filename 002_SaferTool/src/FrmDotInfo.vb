@@ -12,7 +12,7 @@ Public Class FrmDotInfo
     ''' <summary>
     ''' Placeholders in order: {0} DOT number, {1} prefix, {2} docket number, {3} legal name, {4}
     ''' DBA name, {5} state code. Search fills only one of {0}, {2}, {3} or {4}; the prefix is
-    ''' always "MC". Values go in as typed.
+    ''' always "MC". Values go in URL-encoded.
     ''' </summary>
     Private Const _PostData As String = "n_dotno={0}&s_prefix={1}&n_docketno={2}&s_legalname={3}&s_dbaname={4}&s_state={5}&pv_vpath=LIVIEW"
     Dim StateList As List(Of state)
@@ -88,7 +88,7 @@ Public Class FrmDotInfo
     End Sub
     Private Sub txtName_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtName.TextChanged
         ' The state list is usable only while a name is entered. A state picked earlier stays
-        ' selected and is still sent with DOT or MC searches.
+        ' selected but is sent only with a name search.
         cboState.Enabled = txtName.Text <> ""
     End Sub
     Private Sub imgLogo_Click(sender As System.Object, e As System.EventArgs) Handles imgLogo.Click
@@ -106,9 +106,9 @@ Public Class FrmDotInfo
         If txtName.Text <> "" Then
             If cboState.Text <> "" Then
                 If radioLegalName.IsChecked Then
-                    wp.postData = String.Format(_PostData, "", "MC", "", txtName.Text, "", cboState.SelectedValue)
+                    wp.postData = String.Format(_PostData, "", "MC", "", System.Net.WebUtility.UrlEncode(txtName.Text), "", cboState.SelectedValue)
                 Else
-                    wp.postData = String.Format(_PostData, "", "MC", "", "", txtName.Text, cboState.SelectedValue)
+                    wp.postData = String.Format(_PostData, "", "MC", "", "", System.Net.WebUtility.UrlEncode(txtName.Text), cboState.SelectedValue)
                 End If
             Else
                 ErrorProvider1.SetError(cboState, "State is required for Name search")
@@ -117,16 +117,15 @@ Public Class FrmDotInfo
 
         End If
 
-        ' DOT and MC searches still send cboState.SelectedValue. With no selection it is Nothing,
-        ' and String.Format writes that as an empty string.
+        ' DOT and MC searches send no state: the state list is disabled while no name is typed.
         If wp.postData = "" AndAlso txtDotNr.Text <> "" Then
             '                                              DOt,  Type, MC,  Legal, DBA,           State 
-            wp.postData = String.Format(_PostData, txtDotNr.Text, "MC", "", "", "", cboState.SelectedValue)
+            wp.postData = String.Format(_PostData, System.Net.WebUtility.UrlEncode(txtDotNr.Text), "MC", "", "", "", "")
         End If
 
         If wp.postData = "" AndAlso txtMcNr.Text <> "" Then
             '                                              DOt, Type, MC,              Legal, DBA, State 
-            wp.postData = String.Format(_PostData, "", "MC", txtMcNr.Text, "", "", cboState.SelectedValue)
+            wp.postData = String.Format(_PostData, "", "MC", System.Net.WebUtility.UrlEncode(txtMcNr.Text), "", "", "")
         End If
 
         If wp.postData = "" Then

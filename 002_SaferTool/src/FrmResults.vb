@@ -52,8 +52,8 @@ Public Class FrmResults
         ' overwrite a PDF that may still be open.
         Dim pdfFileName As String = String.Format("{0}\{1}.pdf", tempFolder, Guid.NewGuid.ToString())
 
-        ' Output to a file. 
-        My.Computer.FileSystem.WriteAllText(pdfFileName, result.ToString, False)
+        ' Output to a file, a byte for each character, as InternetPageIO read the reply.
+        My.Computer.FileSystem.WriteAllText(pdfFileName, result.ToString, False, System.Text.Encoding.GetEncoding(28591))
 
         Try
             ' Opens the file with whatever program is registered for .pdf; a failure shows a

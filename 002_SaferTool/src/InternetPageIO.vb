@@ -46,6 +46,8 @@ Public Class InternetPageIO
     ''' <summary>
     ''' Posts postData as a form to uri and returns the page, or Nothing when Cancel ended the
     ''' request. Failures other than cancelling are thrown. With RaiseEvents False no event is raised.
+    ''' A reply without a charset is read a character for each byte (Latin-1), so a binary reply such
+    ''' as a PDF keeps its bytes.
     ''' </summary>
     Public Function GetPostedPage(ByVal uri As Uri, ByVal postData As String, ByVal Referer As Uri, ByVal RaiseEvents As Boolean) As String
         _Cancelled = False
@@ -66,7 +68,8 @@ Public Class InternetPageIO
             End Using
             Using response As WebResponse = request.GetResponse()
                 SetState(IOStatesENUM.StartingDownload, RaiseEvents)
-                Using reader As New StreamReader(response.GetResponseStream())
+                Dim charset As String = CType(response, HttpWebResponse).CharacterSet
+                Using reader As New StreamReader(response.GetResponseStream(), Encoding.GetEncoding(If(String.IsNullOrEmpty(charset), "ISO-8859-1", charset)))
                     SetState(IOStatesENUM.IO, RaiseEvents)
                     Dim page As String = reader.ReadToEnd()
                     SetState(IOStatesENUM.Completed, RaiseEvents)

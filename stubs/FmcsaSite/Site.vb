@@ -4,7 +4,7 @@
 ' http_proxy=http://127.0.0.1:8401, writing out these pages from carriers.csv:
 ' - POST /LIVIEW/pkg_carrquery.prc_carrlist: a table with a header row and a row per carrier (USDOT,
 '   docket, legal name, DBA name, city, state, and a form posting pv_apcant_id to prc_getdetail).
-' - POST /reports/rwservlet (p_apcant): a one-page PDF naming the carrier.
+' - POST /reports/rwservlet (p_apcant): a one-page binary PDF naming the carrier.
 ' - POST /query.asp (query_param USDOT, MC_MX or NAME, query_string): the snapshot of a carrier, a
 '   list of links to the snapshots of the carriers whose name starts with the text, or
 '   "Record Not Found".
@@ -83,7 +83,8 @@ Public Module Site
                 status = "404 Not Found"
                 page = "<html><body>Not Found</body></html>"
             End If
-            Dim bytes() As Byte = Encoding.ASCII.GetBytes(page)
+            ' Latin-1 writes each character as the one byte of the same code.
+            Dim bytes() As Byte = Encoding.GetEncoding(28591).GetBytes(page)
             Send(stream, String.Format("HTTP/1.1 {0}{1}Content-Type: {2}{1}Content-Length: {3}{1}Connection: close{1}{1}", status, vbCrLf, type, bytes.Length))
             stream.Write(bytes, 0, bytes.Length)
         End Using
@@ -160,7 +161,8 @@ Public Module Site
             "<< /Type /Page /Parent 2 0 R /MediaBox [0 0 612 792] /Contents 4 0 R /Resources << /Font << /F1 5 0 R >> >> >>",
             String.Format("<< /Length {0} >>{1}stream{1}{2}{1}endstream", text.Length, vbLf, text),
             "<< /Type /Font /Subtype /Type1 /BaseFont /Helvetica >>"}
-        Dim pdf As New StringBuilder("%PDF-1.4" & vbLf)
+        ' The second line is a comment of bytes above 127, as PDF writers add to mark a binary file.
+        Dim pdf As New StringBuilder("%PDF-1.4" & vbLf & "%" & ChrW(226) & ChrW(227) & ChrW(207) & ChrW(211) & vbLf)
         Dim offsets As New List(Of Integer)
         For i As Integer = 0 To objects.Length - 1
             offsets.Add(pdf.Length)

@@ -28,6 +28,11 @@ Public Class FrmDotInfoTests
         Assert.Equal("MC345678", acme.lblDocket.Text)
         Assert.Equal("ACME EXPRESS", acme.lblDBA.Text)
         Assert.Equal("DALLAS, TX", acme.lblLocation.Text)
+        OnUi(Sub()
+                 results.ForEach(Sub(r) r.Close())
+                 _Form.txtName.Text = "A & B"
+             End Sub)
+        Assert.Equal("A & B TRANSPORT", Search(_Form.btnSearch).Single().txtName.Text)
     End Sub
 
     <Fact>
@@ -139,7 +144,7 @@ Public Class FrmDotInfoTests
         Dim r As FrmResults = Search(_Form.btnSearch).Single()
         Assert.Equal("GREAT LAKES TANK LINES", r.txtName.Text)
         Dim text As String = GetReport(r)
-        Assert.StartsWith("%PDF", text)
+        Assert.StartsWith("%PDF-1.4" & vbLf & "%" & ChrW(226) & ChrW(227) & ChrW(207) & ChrW(211) & vbLf, text)
         Assert.Contains("GREAT LAKES TANK LINES", text)
         Assert.Contains("MC401224", text)
     End Sub

@@ -96,7 +96,7 @@ Public Module Ui
     End Function
 
     ''' <summary>
-    ''' Clicks Get Report and returns the text of the PDF file it wrote to the temp folder. With no
+    ''' Clicks Get Report and returns the PDF file it wrote to the temp folder, a character a byte. With no
     ''' PDF viewer on the machine, the program's "can't open" message is taken too.
     ''' </summary>
     Public Function GetReport(r As FrmResults) As String
@@ -106,7 +106,7 @@ Public Module Ui
         Dim pdf As String = Directory.GetFiles(Path.GetTempPath(), "*.pdf").Except(before).Single()
         If Not File.Exists("/usr/bin/xdg-open") Then Assert.StartsWith("Unable to open PDF file: ", TakeMessage())
         WaitUntil(Function() r.lblStatus.Text = "Ready" AndAlso Not r.lblStatus.Visible)
-        Dim text As String = File.ReadAllText(pdf)
+        Dim text As String = File.ReadAllText(pdf, System.Text.Encoding.GetEncoding(28591))
         File.Delete(pdf)
         Return text
     End Function
