@@ -10,7 +10,7 @@ Public Class cPackedDataAttribute
     End Sub
     ReadOnly Property Entry As String
         Get
-            Return String.Format("{0}={1}{2}{1}", AttrName, Chr(34), AttrValue)
+            Return String.Format("{0}={1}{2}{1}", AttrName, Chr(34), cHtmlEncoder.EncodeValue(AttrValue))
         End Get
     End Property
 End Class
@@ -341,7 +341,7 @@ Public Class cPackedDataEntry
         Dim sb As New StringBuilder(_FldName)
         If Me._Attrlist IsNot Nothing Then
             For Each att As KeyValuePair(Of String, cPackedDataAttribute) In _Attrlist
-                sb.AppendFormat(" {1}={0}{2}{0}", Chr(34), att.Value.AttrName, cHtmlEncoder.EncodeValue(att.Value.AttrValue))
+                sb.Append(" " & att.Value.Entry)
             Next
         End If
         ' The element value and the attribute values are encoded. The closing tag comes from
@@ -398,7 +398,7 @@ Public Class cPackedDataEntry
                 Dim sb As New StringBuilder(_FldName)
                 If Me._Attrlist IsNot Nothing Then
                     For Each att As KeyValuePair(Of String, cPackedDataAttribute) In _Attrlist
-                        sb.AppendFormat(" {1}={0}{2}{0}", Chr(34), att.Value.AttrName, cHtmlEncoder.EncodeValue(att.Value.AttrValue))
+                        sb.Append(" " & att.Value.Entry)
                     Next
                 End If
                 Dim s As String
