@@ -2,7 +2,7 @@
 
 Public Class PackedDataTests
 
-    ' B1: XML read (declaration, root attributes, fields, field attributes) and written in each format.
+    ' XML read (declaration, root attributes, fields, field attributes) and written in each format.
     <Fact>
     Public Sub XmlReadAndWrittenInEachFormat()
         Dim pd As New cPackedData("<?xml version=""1.0""?><rec id=""7""><Name type=""x"">Bob &amp; Co</Name><Age>42</Age></rec>")
@@ -23,7 +23,7 @@ Public Class PackedDataTests
         Assert.Equal("hello", New cPackedData("<rec><data>hello</data></rec>").Value("data"))
     End Sub
 
-    ' B1: text XmlDocument rejects goes to the hand parser, which keeps CDATA and skips comments.
+    ' Text XmlDocument rejects goes to the hand parser, which keeps CDATA and skips comments.
     <Fact>
     Public Sub XmlFallbackParserKeepsCdataAndSkipsComments()
         Dim pd As New cPackedData("<data><Name>Bob</Name><Note><![CDATA[a<b]]></Note><Flag>x & y</Flag></data>")
@@ -43,7 +43,7 @@ Public Class PackedDataTests
         Assert.Contains("Missing attribute start quote", Assert.Throws(Of Exception)(Function() New cPackedData("<data><A x=1>v</A></data>")).Message)
     End Sub
 
-    ' B2: the fixed-length layout without and with field names, and encrypted, both ways.
+    ' The fixed-length layout without and with field names, and encrypted, both ways.
     <Fact>
     Public Sub PackedStringsBothWays()
         Dim plain As New cPackedData({"Bob", "42"})
@@ -70,7 +70,7 @@ Public Class PackedDataTests
         Assert.Equal("Exception when parsing PackedData", Assert.Throws(Of Exception)(Function() New cPackedData("N002004Name003Bob")).Message)
     End Sub
 
-    ' B3: a CSV line read (quotes, empty fields, separator, names) and written.
+    ' A CSV line read (quotes, empty fields, separator, names) and written.
     <Fact>
     Public Sub CsvReadAndWritten()
         Dim pd As New cPackedData("a,'b c',,""d""", Nothing, PackedDataFormatsENUM.CSVFormat, {"x", "y"})
@@ -95,7 +95,7 @@ Public Class PackedDataTests
         Assert.Contains("?CSV Parse Error at position", Assert.Throws(Of Exception)(Function() New cPackedData("a,'open", Nothing, PackedDataFormatsENUM.CSVFormat)).Message)
     End Sub
 
-    ' B4: JSON in and out.
+    ' JSON in and out.
     <Fact>
     Public Sub JsonInAndOut()
         Dim pd As New cPackedData("{""rec"":{""Name"":""Bob"",""Age"":""42""}}")
@@ -108,7 +108,7 @@ Public Class PackedDataTests
         Assert.Equal("42", back.Value("Age"))
     End Sub
 
-    ' B5: HTTP post data in and out.
+    ' HTTP post data in and out.
     <Fact>
     Public Sub HttpPostDataInAndOut()
         Dim pd As New cPackedData("a=1&b=x%20y+z")
@@ -122,7 +122,7 @@ Public Class PackedDataTests
         Assert.Equal("?Parse Error for paramater #2", Assert.Throws(Of Exception)(Sub() back.HTTPData = "a=1&b").Message)
     End Sub
 
-    ' B6: field access, repeated fields, lists and Clone.
+    ' Field access, repeated fields, lists and Clone.
     <Fact>
     Public Sub FieldsAndRepeatedFields()
         Dim pd As New cPackedData("<data><Name>Bob</Name><N>42</N><D>1.5</D><Color>red</Color><Color>blue</Color></data>", Nothing, Nothing, Nothing, ",", True)
@@ -151,7 +151,7 @@ Public Class PackedDataTests
         Assert.Equal("Duplicate fieldname:<A>2</A>", Assert.Throws(Of Exception)(Function() New cPackedData("<data><A>1</A><A>2</A></data>")).InnerException.Message)
     End Sub
 
-    ' B7: change tracking.
+    ' Change tracking.
     <Fact>
     Public Sub ChangeTrackingStates()
         Dim pd As New cPackedData(PackedDataFormatsENUM.FormatXML, False, "", True)

@@ -1,6 +1,6 @@
 Public Class SupportTests
 
-    ' B8: a config file saved and loaded, with encrypted names and values and its events.
+    ' A config file saved and loaded, with encrypted names and values and its events.
     <Fact>
     Public Sub ConfigSavedAndLoaded()
         Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".config")
@@ -54,7 +54,7 @@ Public Class SupportTests
         End Try
     End Sub
 
-    ' B9: encryption with the default key, a string key and a key with IV; CDATA; bad input.
+    ' Encryption with the default key, a string key and a key with IV; CDATA; bad input.
     <Fact>
     Public Sub CryptoRoundTrips()
         Dim def As cCrypto = cCrypto.CreateCrypto()
@@ -75,7 +75,7 @@ Public Class SupportTests
         Assert.Equal("?Decrypt Failed", kv.Decrypt(Convert.ToBase64String(New Byte() {1, 2, 3})))
     End Sub
 
-    ' B10: lines split on CR, pages, parts of a line and CSV of a line.
+    ' Lines split on CR, pages, parts of a line and CSV of a line.
     <Fact>
     Public Sub ParseLinesSplitsPagesAndCsv()
         Dim pl As New cParseLines("A" & vbCrLf & vbFormFeed & "B,'x y',3" & vbCr & "Cdef")
@@ -95,7 +95,7 @@ Public Class SupportTests
         Assert.Throws(Of Exception)(Sub() pl.ParseCSV("'open"))
     End Sub
 
-    ' B11: parameters by index and by name.
+    ' Parameters by index and by name.
     <Fact>
     Public Sub ParseParamsByIndexAndName()
         Dim pp As New cParseParams("name=value;other='x';last=a=b")
@@ -114,14 +114,13 @@ Public Class SupportTests
         Assert.Equal("x", New cParseParams("a='x'").Value("a"))
     End Sub
 
-    ' B12
     <Fact>
     Public Sub IsEmail()
         Assert.True(Utility.isEmail("bob.smith@mail.example.com"))
         Assert.False(Utility.isEmail("bob@"))
     End Sub
 
-    ' B13: an entry alone: attributes, Entry in each format and CDATA.
+    ' An entry alone: attributes, Entry in each format and CDATA.
     <Fact>
     Public Sub EntryAttributesAndFormats()
         Dim e As New cPackedDataEntry("Bob's, ""B""", "Name")

@@ -10,7 +10,6 @@ Public Class FrmDotInfo3Tests
         CloseAll()
     End Sub
 
-    ' S1
     <Fact>
     Public Sub MainOpensFrmDotInfo3()
         Dim main As New Thread(Sub() AppMain.Main())
@@ -21,7 +20,6 @@ Public Class FrmDotInfo3Tests
         Assert.True(main.Join(10000))
     End Sub
 
-    ' S9, and Get Report for its result (S12)
     <Fact>
     Public Sub SearchByUsdotNumberShowsTheSnapshot()
         OnUi(Sub() _Form.txtDotNr.Text = "1234567")
@@ -34,7 +32,6 @@ Public Class FrmDotInfo3Tests
         Assert.Contains("L&I Carrier Report: ACME FREIGHT LINES INC", GetReport(r))
     End Sub
 
-    ' S10
     <Fact>
     Public Sub SearchByMcMxNumber()
         OnUi(Sub() _Form.txtMcNr.Text = "401228")
@@ -43,14 +40,12 @@ Public Class FrmDotInfo3Tests
         Assert.Equal("MONTERREY, NL", r.lblLocation.Text)
     End Sub
 
-    ' S11
     <Fact>
     Public Sub SearchByNameShowsTheSnapshotOfEachMatch()
         OnUi(Sub() _Form.txtName.Text = "acme")
         Assert.Equal({"1234567", "1234568"}, Search(_Form.btnSearch).Select(Function(r) r.lblDotNr.Text).OrderBy(Function(n) n))
     End Sub
 
-    ' S12
     <Fact>
     Public Sub NoInputOrNoRecordIsTold()
         Click(_Form.btnSearch)

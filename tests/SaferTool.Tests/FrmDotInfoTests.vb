@@ -17,7 +17,6 @@ Public Class FrmDotInfoTests
         OnUi(Sub() _Form.cboState.SelectedIndex = _Form.cboState.FindStringExact(name))
     End Sub
 
-    ' S2
     <Fact>
     Public Sub SearchByLegalNameAndStateShowsEachCarrier()
         OnUi(Sub() _Form.txtName.Text = "acme")
@@ -45,7 +44,6 @@ Public Class FrmDotInfoTests
         Assert.Equal("DESERT SUN LOGISTICS LLC", Search(_Form.btnSearch).Single().txtName.Text)
     End Sub
 
-    ' S3
     <Fact>
     Public Sub SearchByDotNumber()
         OnUi(Sub() _Form.txtDotNr.Text = "2045316")
@@ -54,7 +52,6 @@ Public Class FrmDotInfoTests
         Assert.Equal("TORONTO, ON", r.lblLocation.Text)
     End Sub
 
-    ' S4
     <Fact>
     Public Sub SearchByMcNumber()
         OnUi(Sub() _Form.txtMcNr.Text = "401229")
@@ -63,7 +60,6 @@ Public Class FrmDotInfoTests
         Assert.Equal("2045319", r.lblDotNr.Text)
     End Sub
 
-    ' S5
     <Fact>
     Public Sub NameWithoutStateSetsTheErrorAndSendsNothing()
         OnUi(Sub()
@@ -89,7 +85,6 @@ Public Class FrmDotInfoTests
         Assert.Empty(OpenForms(Of FrmResults)())
     End Sub
 
-    ' S6
     <Fact>
     Public Sub ClickWhileBusyCancelsTheRequest()
         Dim silent As New TcpListener(Net.IPAddress.Loopback, 0)
@@ -128,7 +123,6 @@ Public Class FrmDotInfoTests
         End Try
     End Sub
 
-    ' S7
     <Fact>
     Public Sub HelpImageOpensHelpAndCloseImageCloses()
         Click(_Form.imgHelp)
@@ -137,7 +131,6 @@ Public Class FrmDotInfoTests
         WaitUntil(Function() _Form.IsDisposed)
     End Sub
 
-    ' S8
     <Fact>
     Public Sub GetReportWritesTheReportToTheTempFolder()
         OnUi(Sub() _Form.txtDotNr.Text = "2045314")
