@@ -100,7 +100,7 @@ Public Class cCrypto
         If _UseCDATA Or UseCDATA Then
             Return "<![CDATA[" & NewString & "]]>"
         Else
-            Return Convert.ToBase64String(ms.ToArray())
+            Return NewString
         End If
     End Function
 
@@ -172,14 +172,12 @@ Public Class cCrypto
             Dim i As Integer = 0
             While i < 8
                 Ky(i) = res(i)
-                Math.Max(System.Threading.Interlocked.Increment(i), _
-                         i - 1)
+                i += 1
             End While
             i = 8
             While i < 16
                 IV(i - 8) = res(i)
-                Math.Max(System.Threading.Interlocked.Increment(i), _
-                         i - 1)
+                i += 1
             End While
 
             Return True
