@@ -67,13 +67,9 @@ Public Class cPackedDataEntry
     ''' </summary>
     Public Sub AcceptChanges()
         If _Attrlist Is Nothing Then Exit Sub
-        Dim b As Boolean
-        b = _Attrlist.ContainsKey("orivalue")
-        If b Then _Attrlist.Remove("orivalue")
-        b = _Attrlist.ContainsKey("added")
-        If b Then _Attrlist.Remove("added")
-        b = _Attrlist.ContainsKey("deleted")
-        If b Then _Attrlist.Remove("deleted")
+        If _Attrlist.ContainsKey("orivalue") Then _Attrlist.Remove("orivalue")
+        If _Attrlist.ContainsKey("added") Then _Attrlist.Remove("added")
+        If _Attrlist.ContainsKey("deleted") Then _Attrlist.Remove("deleted")
     End Sub
 
     ReadOnly Property FieldState As FieldStateENUM
@@ -227,13 +223,13 @@ Public Class cPackedDataEntry
     ''' </summary>
     Property SeqNr As Integer
         Get
-            Return (_Flags And &H3F8) \ 8
+            Return (_Flags And PackedDataEntryFlagsENUM.IndexMask) \ PackedDataEntryFlagsENUM.IndexStartBit
         End Get
         Set(value As Integer)
             ' The value is shifted but not masked, so it must be 0 to 127; a larger or negative
             ' value overwrites other flag bits. Example: Flags 3 with SeqNr = 5 gives 3 Or 40 =
             ' 43.
-            _Flags = (_Flags And Not &H3F8) Or (value * 8)
+            _Flags = (_Flags And Not PackedDataEntryFlagsENUM.IndexMask) Or (value * PackedDataEntryFlagsENUM.IndexStartBit)
         End Set
     End Property
 
@@ -624,7 +620,6 @@ Public Class cParseLines
             While ptr < value.Length
                 Dim chr As String = value.Substring(ptr, 1)
                 Dim chrcode As Integer = AscW(chr)
-                Dim substr As String = value.Substring(ptr)
                 ptr += 1
                 Select Case state
                     Case ParseCSVStates.WaitingForData
@@ -660,10 +655,10 @@ Public Class cParseLines
                         ' separator, space, tab or line feed then throws.
                         If chrcode = QuoteChar Then
                             fldnr += 1
-                            ' Flag 1 marks a quoted field, and 2 is added when the quote was a
-                            ' single quote.
+                            ' Quoted marks a quoted field, and UseSingleQuote is added when the
+                            ' quote was a single quote.
                             _Entries.Add(New cPackedDataEntry(value.Substring(prevstart - 1, ptr - prevstart), GetCSVFieldName(fldnr, CSVFieldNames), _
-                            CType(1 Or If(chrcode = AscW("'"), 2, 0), PackedDataEntryFlagsENUM), False, False))
+                            CType(PackedDataEntryFlagsENUM.Quoted Or If(chrcode = AscW("'"), PackedDataEntryFlagsENUM.UseSingleQuote, 0), PackedDataEntryFlagsENUM), False, False))
                             state = ParseCSVStates.WaitingForDelim
                             QuoteChar = -1
                         End If

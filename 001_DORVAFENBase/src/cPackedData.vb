@@ -260,7 +260,7 @@ Public Class cPackedData
                                 End If
                                 FieldLen = Integer.Parse(PackedData.Substring(Pntr, 3))
                                 Pntr += 3
-                                pEntry.Value(0) = PackedData.Substring(Pntr, FieldLen)
+                                pEntry.Value = PackedData.Substring(Pntr, FieldLen)
                                 Pntr += FieldLen
                                 AddEntry(pEntry)
                             Next
@@ -308,9 +308,9 @@ Public Class cPackedData
                 Throw New Exception(Result)
             End If
             'is this an array?
-            If (_Entries.Count = 1 AndAlso _FldNames(0).FldName = "data" AndAlso _Entries("data").Value(0).StartsWith("<")) Then
+            If (_Entries.Count = 1 AndAlso _FldNames(0).FldName = "data" AndAlso _Entries("data").Value.StartsWith("<")) Then
                 'yes, try copy out data
-                Result = ParseXML(_Entries("data").Value(0), Nothing)
+                Result = ParseXML(_Entries("data").Value, Nothing)
                 If Result <> "OK" Then
                     Throw New Exception(Result)
                 End If
@@ -373,7 +373,7 @@ Public Class cPackedData
     Private Function BuildHTTPData() As String
         Dim Params(_FldNames.Count - 1) As String
         For I As Integer = 0 To _FldNames.Count - 1
-            Params(I) = _FldNames(I).FldName & "=" & System.Net.WebUtility.UrlEncode(_FldNames(I).Value(0))
+            Params(I) = _FldNames(I).FldName & "=" & System.Net.WebUtility.UrlEncode(_FldNames(I).Value)
         Next
         Return String.Join("&", Params)
     End Function
@@ -383,8 +383,7 @@ Public Class cPackedData
     ''' stand.
     ''' </summary>
     Private Function ParseHTTPData(ByVal Value As String) As String
-        Dim si As String = Value
-        Dim Params() As String = si.Split({"&"c})
+        Dim Params() As String = Value.Split({"&"c})
         Dim fields() As String
         Dim pEntry As cPackedDataEntry
         Dim bTrackChanges As Boolean
@@ -405,7 +404,7 @@ Public Class cPackedData
     ''' "%" not followed by two hex digits is kept as is.
     ''' </summary>
     Private Function DecodeHTTPString(ByVal Value As String) As String
-        Dim dummy As String = ""
+        Dim decodedChar As String = ""
         Dim html As String = cHtmlEncoder.DecodeValue(Value)
 
         Dim sRet As New System.Text.StringBuilder("")
@@ -417,10 +416,10 @@ Public Class cPackedData
                 iPointer += 1
                 Select Case sChar
                     Case "%"
-                        If (html.Length - iPointer) >= 2 AndAlso HexToChr(html.Substring(iPointer, 2), dummy) Then
+                        If (html.Length - iPointer) >= 2 AndAlso HexToChr(html.Substring(iPointer, 2), decodedChar) Then
                             'ok
                             iPointer += 2
-                            sRet.Append(dummy)
+                            sRet.Append(decodedChar)
                         Else
                             sRet.Append(sChar)
                         End If
@@ -468,17 +467,15 @@ Public Class cPackedData
         Dim FldNr As Integer = 0
         Dim CurrChar As String
         Dim CurrCharCode As Integer
-        Dim TailText As String
         Dim TrackChanges As Boolean
 
         TrackChanges = Me.TrackChanges
         ClearEntries()
         Try
             While Pntr < value.Length
-                'Get currchar (as string and code), store syregus "tail" and increment pointer
+                'Get currchar (as string and code) and increment pointer
                 CurrChar = value.Substring(Pntr, 1)
                 CurrCharCode = AscW(CurrChar)
-                TailText = value.Substring(Pntr)
                 Pntr += 1
                 Select Case State
                     Case ParseCSVStates.WaitingForDelim
@@ -601,7 +598,7 @@ Public Class cPackedData
             For I As Integer = 0 To Count - 1
                 data = _FldNames(I)
                 Dim element As System.Xml.XmlElement = doc.CreateElement(data.FldName)
-                Dim text As System.Xml.XmlText = doc.CreateTextNode(data.Value(0))
+                Dim text As System.Xml.XmlText = doc.CreateTextNode(data.Value)
                 element.AppendChild(text)
                 If IncludeAttributes AndAlso (data.HasAttributes) Then
                     For Each pAttr As KeyValuePair(Of String, cPackedDataAttribute) In data.Attributes
@@ -630,7 +627,7 @@ Public Class cPackedData
         'XML header
         If (Format And PackedDataFormatsENUM.FormatXMLNoHeaderBit) = 0 Then
             If (Format And PackedDataFormatsENUM.FormatXMLCRLF) <> 0 Then
-                sb.Append("<?xml version=""1.0"" encoding=""utf-8""?>" & vbNewLine)
+                sb.Append(XMLVersionHeader & vbNewLine)
                 sb.Append(RootEntry.GetXMLOpenEntry() & vbNewLine)
             Else
                 sb.Append(XMLVersionHeader)
@@ -787,13 +784,11 @@ Public Class cPackedData
         Dim tagStack As New Stack(Of cPackedDataEntry)
         Dim AttributeList As Dictionary(Of String, cPackedDataAttribute) = Nothing
         Dim CommentStage As Short
-        Dim OpenTagName As String
         If LoggingEnabled Then
             RaiseEvent Log("ParseXML Started")
         End If
-        OpenTagName = Value.Substring(PntrThis)
         ' A declaration is skipped here only when the text starts with it.
-        If OpenTagName.StartsWith("<?xml") Then
+        If Value.Substring(PntrThis).StartsWith("<?xml") Then
             PntrThis = Value.Substring(PntrThis).IndexOf(">") + 1
         End If
 
@@ -866,14 +861,14 @@ Public Class cPackedData
                                 If CurrChar <> "-" Then
                                     Return String.Format("?XML Parse Error,Invalid token or misformed comment at offset {0},Line {1}.{2}", PntrThis, LineNr, CurPos + 1)
                                 End If
-                                CommentStage += CType(1, Short)
+                                CommentStage += 1S
                             Case 3
                                 'waiting for first hyphen
-                                If CurrChar = "-" Then CommentStage += CType(1, Short)
+                                If CurrChar = "-" Then CommentStage += 1S
                             Case 4
                                 'second hyphen (must be followed by ">")
                                 If CurrChar = "-" Then
-                                    CommentStage += CType(1, Short)
+                                    CommentStage += 1S
                                 Else
                                     'no, something wrong.. Let it end anyway
                                     CommentStage = 3
@@ -1107,7 +1102,7 @@ Public Class cPackedData
     Public ReadOnly Property [GetValue](ByVal FldName As String) As String
         Get
             If _Entries Is Nothing Then Return String.Empty
-            If _Entries.ContainsKey(FldName.ToLower) Then Return _Entries(FldName.ToLower).Value(0)
+            If _Entries.ContainsKey(FldName.ToLower) Then Return _Entries(FldName.ToLower).Value
             Return String.Empty
         End Get
     End Property
@@ -1128,7 +1123,7 @@ Public Class cPackedData
         End Get
         Set(value As String)
             If _Entries.ContainsKey(FieldName.ToLower) Then
-                _Entries(FieldName.ToLower).Value(0) = value
+                _Entries(FieldName.ToLower).Value = value
             Else
                 AddEntry(New cPackedDataEntry(value, FieldName, Nothing, True, TrackChanges))
             End If
@@ -1151,11 +1146,11 @@ Public Class cPackedData
     Default Public Property Item(ByVal Index As Integer) As String
         Get
             If Index < 0 Or Index >= _FldNames.Count Then Return String.Empty
-            Return _FldNames(Index).Value(Nothing)
+            Return _FldNames(Index).Value
         End Get
         Set(value As String)
             If Index >= 0 And Index < _FldNames.Count Then
-                _FldNames(Index).Value(Nothing) = value
+                _FldNames(Index).Value = value
             End If
         End Set
     End Property
@@ -1171,7 +1166,7 @@ Public Class cPackedData
                 Return String.Empty
             End If
             If Index >= FldEntry.DupCnt Then Return String.Empty 'accept 1 but not 0!
-            Return _Entries(FieldName.ToLower & "_" & (Index + 1)).Value(Nothing)
+            Return _Entries(FieldName.ToLower & "_" & (Index + 1)).Value
         End Get
         Set(value As String)
             Me.Value(FieldName) = value
@@ -1372,7 +1367,7 @@ Public Class cPackedData
         Get
             Dim RetVal(_FldNames.Count - 1) As String
             For I As Integer = 0 To _FldNames.Count - 1
-                RetVal(I) = _FldNames(I).FldName & "=" & _FldNames(I).Value(Nothing)
+                RetVal(I) = _FldNames(I).FldName & "=" & _FldNames(I).Value
             Next
             Return RetVal
         End Get
