@@ -53,7 +53,7 @@ Public Class FrmResults
         Dim pdfFileName As String = String.Format("{0}\{1}.pdf", tempFolder, Guid.NewGuid.ToString())
 
         ' Output to a file, a byte for each character, as InternetPageIO read the reply.
-        My.Computer.FileSystem.WriteAllText(pdfFileName, result.ToString, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
+        My.Computer.FileSystem.WriteAllText(pdfFileName, result, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
 
         Try
             ' Opens the file with whatever program is registered for .pdf; a failure shows a
