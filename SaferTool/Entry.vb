@@ -2,7 +2,7 @@ Imports DORVAFEN.Base
 
 
 ''' <summary>
-''' Part of the DOT response class. Defines values for the search term (DOT Physician name, address, NPI number)
+''' Part of the DOT response class. Defines values for the search result (carrier name, DBA name, location, USDOT and docket numbers)
 ''' </summary>
 Public Class Entry
 
