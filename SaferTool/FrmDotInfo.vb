@@ -8,13 +8,13 @@ Imports System.Web
 ''' </summary>
 Public Class FrmDotInfo
     ' We need the path for a base page...
-    Private Const _BasePage As String = "http://li-public.fmcsa.dot.gov/LIVIEW/pkg_carrquery.prc_carrlist"
+    Friend Const _BasePage As String = "http://li-public.fmcsa.dot.gov/LIVIEW/pkg_carrquery.prc_carrlist"
     ''' <summary>
     ''' Placeholders in order: {0} DOT number, {1} prefix, {2} docket number, {3} legal name, {4}
     ''' DBA name, {5} state code. Search fills only one of {0}, {2}, {3} or {4}; the prefix is
     ''' always "MC". Values go in URL-encoded.
     ''' </summary>
-    Private Const _PostData As String = "n_dotno={0}&s_prefix={1}&n_docketno={2}&s_legalname={3}&s_dbaname={4}&s_state={5}&pv_vpath=LIVIEW"
+    Friend Const _PostData As String = "n_dotno={0}&s_prefix={1}&n_docketno={2}&s_legalname={3}&s_dbaname={4}&s_state={5}&pv_vpath=LIVIEW"
     Dim StateList As List(Of state)
 
     ''' <summary>

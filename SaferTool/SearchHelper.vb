@@ -7,9 +7,6 @@ Imports MIL.Html
 ''' </summary>
 Public Class SearchHelper
 
-    Private Const _CarrierListPage As String = "http://li-public.fmcsa.dot.gov/LIVIEW/pkg_carrquery.prc_carrlist"
-    Private Const _CarrierListPostData As String = "n_dotno={0}&s_prefix=MC&n_docketno=&s_legalname=&s_dbaname=&s_state=&pv_vpath=LIVIEW"
-
     Private ReadOnly _Owner As Form
     Private ReadOnly _IO As InternetPageIO
 
@@ -106,8 +103,8 @@ Public Class SearchHelper
             End Select
         Next
         If e.GetRef("DOTNr") = "" Then Exit Sub
-        Dim part As New WorkPackage With {.WorkCode = WorkPackage.WorkCodeENUM.GetPDFPart1, .URI = New Uri(_CarrierListPage),
-                                          .postData = String.Format(_CarrierListPostData, e.GetRef("DOTNr"))}
+        Dim part As New WorkPackage With {.WorkCode = WorkPackage.WorkCodeENUM.GetPDFPart1, .URI = New Uri(FrmDotInfo._BasePage),
+                                          .postData = String.Format(FrmDotInfo._PostData, System.Net.WebUtility.UrlEncode(e.GetRef("DOTNr")), "MC", "", "", "", "")}
         Fetch(part)
         If part.Entries.Count > 0 Then e.SetItem("rptNr", part.Entries(0).GetItem("rptNr"))
         wp.Entries.Add(e)
