@@ -308,7 +308,7 @@ Public Class cPackedData
                 Throw New Exception(Result)
             End If
             'is this an array?
-            If (_Entries.Count = 1 AndAlso _FldNames(0).FldName = "data" AndAlso _Entries("data").Value.StartsWith("<")) Then
+            If (_Entries.Count = 1 AndAlso _FldNames(0).FldName = "data" AndAlso _Entries("data").Value.TrimStart().StartsWith("<")) Then
                 'yes, try copy out data
                 Result = ParseXML(_Entries("data").Value, Nothing)
                 If Result <> "OK" Then

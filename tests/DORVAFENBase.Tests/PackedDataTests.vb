@@ -33,6 +33,8 @@ Public Class PackedDataTests
         Assert.Equal("x & y", pd.Value("Flag"))
         Assert.Equal("Bob", New cPackedData("<data><!-- note --><Name>Bob</Name></data>").Value("Name"))
         Assert.Equal("1", New cPackedData("<?xml-stylesheet href='s.xsl'?><data><a>1</a></data>").Value("a"))
+        Dim indented As New cPackedData(New cPackedData({"1", "two"}, {"a", "b"}).XML(False, PackedDataFormatsENUM.FormatXMLNonVerbose Or PackedDataFormatsENUM.FormatXMLCRLF))
+        Assert.Equal({"1", "two"}, indented.Items)
     End Sub
 
     <Fact>
